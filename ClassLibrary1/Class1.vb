@@ -12,7 +12,8 @@ Public Class Class1
     Public Shared Function SignHashed(ByVal certificate As X509Certificate2, ByVal source As String, ByVal output As String) As Boolean
         Try
             Dim reader As New PdfReader(File.ReadAllBytes(source))
-            Using stream As New FileStream(output, FileMode.Create)
+            ' Written to output only once signed, so that a failure leaves a file signed in place as it was.
+            Using stream As New MemoryStream
                 Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, stream, Chr(0))
                 Dim appearance As PdfSignatureAppearance = stamper.SignatureAppearance
                 Dim chain As Org.BouncyCastle.X509.X509Certificate() = {New Org.BouncyCastle.X509.X509CertificateParser().ReadCertificate(certificate.RawData)}
@@ -40,6 +41,7 @@ Public Class Class1
                 Dim update As New PdfDictionary
                 update.Put(PdfName.Contents, New PdfString(contents).SetHexWriting(True))
                 appearance.Close(update)
+                File.WriteAllBytes(output, stream.ToArray())
             End Using
             Return True
         Catch

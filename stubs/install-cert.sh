@@ -4,7 +4,13 @@
 set -e
 PASSWORD=test
 DIR=$(mktemp -d)
-openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=SignOffline Test" -keyout "$DIR/key.pem" -out "$DIR/cert.pem"
+# Mono hands a key on to its TLS library in a form that library refuses when a part of the key
+# is shorter than its full length, and the certificate then comes without its key: make keys
+# until no part is short (d 256 bytes, p, q, dp, dq and qinv 128).
+until [ -s "$DIR/key.pem" ] && openssl asn1parse -in "$DIR/key.pem" | awk -F: '(NR == 5 && length($NF) < 512) || (NR > 5 && length($NF) < 256) { short = 1 } END { exit short }'; do
+    openssl genrsa -traditional -out "$DIR/key.pem" 2048 2>/dev/null
+done
+openssl req -x509 -new -key "$DIR/key.pem" -days 3650 -subj "/CN=SignOffline Test" -out "$DIR/cert.pem"
 openssl pkcs12 -export -legacy -passout pass:$PASSWORD -inkey "$DIR/key.pem" -in "$DIR/cert.pem" -out "$DIR/test.pfx"
 certmgr -add -c -p $PASSWORD My "$DIR/test.pfx"
 certmgr -importKey -c -p $PASSWORD My "$DIR/test.pfx"

@@ -116,6 +116,7 @@ ErrorHandler:
                 ' backwards.
                 Lstsign.Items.Insert(0, Trim(VB6.GetItemString(LstName, i)))
                 LstName.Items.RemoveAt(i)
+                CboPath.Items.RemoveAt(i)
                 Count = Count + 1
             End If
         Next

@@ -14,7 +14,7 @@ Public Class Class1
             Dim reader As New PdfReader(File.ReadAllBytes(source))
             ' Written to output only once signed, so that a failure leaves a file signed in place as it was.
             Using stream As New MemoryStream
-                Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, stream, Chr(0))
+                Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, stream, Chr(0), Nothing, True)
                 Dim appearance As PdfSignatureAppearance = stamper.SignatureAppearance
                 Dim chain As Org.BouncyCastle.X509.X509Certificate() = {New Org.BouncyCastle.X509.X509CertificateParser().ReadCertificate(certificate.RawData)}
                 appearance.SetCrypto(Nothing, chain, Nothing, Nothing)

@@ -10,10 +10,10 @@ Public Class FormTests
     Private folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
 
     ' Starts the main form, as the program does, in a folder holding a.pdf and a subfolder with
-    ' b.PDF, c.xlsx and d.txt.
+    ' b.pdf, c.XLSX and d.txt.
     Private Function OpenForm() As FrmSignOffline
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
-        For Each name As String In {"a.pdf", "sub/b.PDF", "sub/c.xlsx", "sub/d.txt"}
+        For Each name As String In {"a.pdf", "sub/b.pdf", "sub/c.XLSX", "sub/d.txt"}
             File.WriteAllText(Path.Combine(folder, name), "")
         Next
         Environment.CurrentDirectory = folder
@@ -31,14 +31,21 @@ Public Class FormTests
         CType(form.Controls(name), Button).PerformClick()
     End Sub
 
+    ' Selects the file (none when name is Nothing) in the file list showing the folder, then presses '>>'.
+    Private Shared Sub Queue(ByVal form As Form, ByVal folder As String, ByVal name As String)
+        Dim files As FileListBox = form.Controls("fileListBox1")
+        files.Path = folder
+        files.SelectedItem = name
+        Click(form, "Button1")
+    End Sub
+
     <Fact>
     Public Sub QueueAddsSelectedFileAndItsFolder()
         Using form As FrmSignOffline = OpenForm()
-            Click(form, "Button1")
+            Queue(form, folder, Nothing)
             Assert.Empty(Items(form, "LstName"))
 
-            CType(form.Controls("fileListBox1"), FileListBox).SelectedItem = "a.pdf"
-            Click(form, "Button1")
+            Queue(form, folder, "a.pdf")
             Assert.Equal({"a.pdf"}, Items(form, "LstName"))
             Assert.Equal({folder}, Items(form, "CboPath"))
         End Using
@@ -47,13 +54,9 @@ Public Class FormTests
     <Fact>
     Public Sub UnqueueRemovesSelectedRowFromBothLists()
         Using form As FrmSignOffline = OpenForm()
-            Dim files As FileListBox = form.Controls("fileListBox1")
             Dim queued As ListBox = form.Controls("LstName")
-            files.SelectedItem = "a.pdf"
-            Click(form, "Button1")
-            files.Path = Path.Combine(folder, "sub")
-            files.SelectedItem = "c.xlsx"
-            Click(form, "Button1")
+            Queue(form, folder, "a.pdf")
+            Queue(form, Path.Combine(folder, "sub"), "c.XLSX")
 
             queued.SelectedIndex = -1
             Click(form, "Button2")
@@ -62,7 +65,7 @@ Public Class FormTests
 
             queued.SelectedIndex = 0
             Click(form, "Button2")
-            Assert.Equal({"c.xlsx"}, Items(form, "LstName"))
+            Assert.Equal({"c.XLSX"}, Items(form, "LstName"))
             Assert.Equal({Path.Combine(folder, "sub")}, Items(form, "CboPath"))
         End Using
     End Sub
@@ -73,7 +76,7 @@ Public Class FormTests
             Dim folders As DirListBox = form.Controls("dirListBox1")
             folders.SelectedItem = Path.Combine(folder, "sub")
             GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(folders, {EventArgs.Empty})
-            Assert.Equal({"b.PDF", "c.xlsx"}, Items(form, "fileListBox1"))
+            Assert.Equal({"b.pdf", "c.XLSX"}, Items(form, "fileListBox1"))
         End Using
     End Sub
 End Class

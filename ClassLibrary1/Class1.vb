@@ -12,7 +12,8 @@ Public Class Class1
     Public Shared Function SignHashed(ByVal certificate As X509Certificate2, ByVal source As String, ByVal output As String) As Boolean
         Try
             Dim reader As New PdfReader(File.ReadAllBytes(source))
-            ' Written to output only once signed, so that a failure leaves a file signed in place as it was.
+            ' Written to output only once signed, so that a failure leaves a file signed in place as it was;
+            ' appended, so that signatures the file already holds stay valid.
             Using stream As New MemoryStream
                 Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, stream, Chr(0), Nothing, True)
                 Dim appearance As PdfSignatureAppearance = stamper.SignatureAppearance

@@ -92,10 +92,11 @@ Public Class FileListBox
     Private Sub Refill()
         Items.Clear()
         Dim names As New List(Of String)
+        Dim patterns As String() = _pattern.ToLower().Split(";"c)
         For Each file As String In Directory.GetFiles(_path)
             Dim name As String = IO.Path.GetFileName(file)
-            For Each one As String In _pattern.Split(";"c)
-                If name.ToLower() Like one.Trim().ToLower() Then
+            For Each one As String In patterns
+                If name.ToLower() Like one.Trim() Then
                     names.Add(name)
                     Exit For
                 End If

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports Xunit
@@ -78,5 +79,55 @@ Public Class FormTests
             GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(folders, {EventArgs.Empty})
             Assert.Equal({"b.pdf", "c.XLSX"}, Items(form, "fileListBox1"))
         End Using
+    End Sub
+
+    ' Answers the open modal windows: No to the output-folder question, else picks the certificate
+    ' at index, if the window lists certificates, and presses OK.
+    Private Shared Sub Answer(ByVal index As Integer)
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().Where(Function(open) open.Modal).ToArray()
+            For Each list As ListView In window.Controls.OfType(Of ListView)()
+                list.Items(index).Selected = True
+            Next
+            Dim buttons As Button() = window.Controls.OfType(Of Button)().ToArray()
+            Dim answer As Button = If(buttons.FirstOrDefault(Function(button) button.Text = "No"), buttons.FirstOrDefault(Function(button) button.Text = "OK"))
+            If answer IsNot Nothing Then answer.PerformClick()
+        Next
+    End Sub
+
+    ' Signs in place with the test certificate, added for the test to the store the program opens,
+    ' its key imported with certmgr as stubs/install-cert.sh does: a second signing finds a file
+    ' queued from another folder, and a file that fails stays queued with its folder.
+    <Fact>
+    Public Sub SignMovesSignedFilesAndKeepsFailedOnesWithTheirFolders()
+        Dim pfx As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "test.pfx")
+        Process.Start(New ProcessStartInfo("certmgr", "-importKey -c -p test My """ & pfx & """") With {.UseShellExecute = False}).WaitForExit()
+        Dim certificate As New X509Certificate2(pfx, "test")
+        Dim store As New X509Store(StoreLocation.CurrentUser)
+        store.Open(OpenFlags.ReadWrite)
+        store.Add(certificate)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub() Answer(store.Certificates.IndexOf(certificate))
+        timer.Start()
+        Try
+            Using form As FrmSignOffline = OpenForm()
+                Dim other As String = Path.Combine(folder, "sub")
+                SigningTests.WritePdf(Path.Combine(folder, "a.pdf"))
+                SigningTests.WritePdf(Path.Combine(other, "b.pdf"))
+                File.WriteAllText(Path.Combine(other, "c.XLSX"), "not a package")
+                Queue(form, folder, "a.pdf")
+                Click(form, "CmdSign")
+                Assert.Equal({"a.pdf"}, Items(form, "Lstsign"))
+
+                Queue(form, other, "b.pdf")
+                Queue(form, other, "c.XLSX")
+                Click(form, "CmdSign")
+                Assert.Equal({"b.pdf"}, Items(form, "Lstsign"))
+                Assert.Equal({"c.XLSX"}, Items(form, "LstName"))
+                Assert.Equal({other}, Items(form, "CboPath"))
+            End Using
+        Finally
+            timer.Stop()
+            store.Remove(certificate)
+        End Try
     End Sub
 End Class

@@ -12,16 +12,21 @@ Public Class SigningTests
     Private Shared ReadOnly Certificate As New X509Certificate2(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "test.pfx"), "test")
     Private folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
-    <Fact>
-    Public Sub SignHashedWritesSignatureThatVerifies()
-        Dim source As String = Path.Combine(folder, "a.pdf")
-        Using stream As FileStream = File.Create(source)
+    ' Writes a small one-page PDF.
+    Friend Shared Sub WritePdf(ByVal name As String)
+        Using stream As FileStream = File.Create(name)
             Dim document As New iTextSharp.text.Document
             PdfWriter.GetInstance(document, stream)
             document.Open()
             document.Add(New iTextSharp.text.Paragraph("a"))
             document.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SignHashedWritesSignatureThatVerifies()
+        Dim source As String = Path.Combine(folder, "a.pdf")
+        WritePdf(source)
         Dim output As String = Path.Combine(folder, "b.pdf")
 
         Assert.True(Class1.SignHashed(Certificate, source, output))

@@ -99,14 +99,14 @@ Public Class FormTests
     ' queued from another folder, and a file that fails stays queued with its folder.
     <Fact>
     Public Sub SignMovesSignedFilesAndKeepsFailedOnesWithTheirFolders()
-        Dim pfx As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "test.pfx")
-        Process.Start(New ProcessStartInfo("certmgr", "-importKey -c -p test My """ & pfx & """") With {.UseShellExecute = False}).WaitForExit()
-        Dim certificate As New X509Certificate2(pfx, "test")
+        Process.Start(New ProcessStartInfo("certmgr", "-importKey -c -p test My """ & SigningTests.Pfx & """") With {.UseShellExecute = False}).WaitForExit()
+        Dim certificate As X509Certificate2 = SigningTests.Certificate
         Dim store As New X509Store(StoreLocation.CurrentUser)
         store.Open(OpenFlags.ReadWrite)
         store.Add(certificate)
+        Dim index As Integer = store.Certificates.IndexOf(certificate)
         Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub() Answer(store.Certificates.IndexOf(certificate))
+        AddHandler timer.Tick, Sub() Answer(index)
         timer.Start()
         Try
             Using form As FrmSignOffline = OpenForm()

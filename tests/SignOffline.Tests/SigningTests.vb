@@ -9,7 +9,8 @@ Imports iTextSharp.text.pdf
 Imports Xunit
 
 Public Class SigningTests
-    Private Shared ReadOnly Certificate As New X509Certificate2(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "test.pfx"), "test")
+    Friend Shared ReadOnly Pfx As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "test.pfx")
+    Friend Shared ReadOnly Certificate As New X509Certificate2(Pfx, "test")
     Private folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
     ' Writes a small one-page PDF.

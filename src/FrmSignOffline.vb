@@ -47,6 +47,8 @@ Public Class FrmSignOffline
         pkg2.Close()
         Return True
 ErrorHandler:
+        ' Close the package if it was opened, so that the file is not left locked.
+        If Not pkg2 Is Nothing Then pkg2.Close()
         Return False
     End Function
 

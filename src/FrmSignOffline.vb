@@ -57,39 +57,39 @@ ErrorHandler:
     End Sub
 
     Private Sub CmdSign_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdSign.Click
-        Dim sucess As Boolean
-        Dim clase As X509Certificate2
+        Dim success As Boolean
+        Dim certificate As X509Certificate2
 
         Dim i As Integer
         Dim Count As Integer
         Dim TotalFile As Integer
-        Dim pat1 As String
-        Dim TmpOut As String
-        Dim PICOUT As String
+        Dim OutputFolder As String
+        Dim PathOutput As String
+        Dim PathFileName As String
 
-        pat1 = ""
-        TmpOut = ""
+        OutputFolder = ""
+        PathOutput = ""
 
         If LstName.Items.Count = 0 Then Exit Sub
         If MsgBox("Bạn có muốn chọn thư mục chứa file đã ký không?", MsgBoxStyle.YesNo, "Thông báo") = MsgBoxResult.Yes Then
             FrmOutput.TxtPath.Text = dirListBox1.Path
             FrmOutput.ShowDialog()
-            pat1 = FrmOutput.TxtPath.Text
-            Label3.Text = "Danh sách file đã ký" & vbCrLf & " ( Đường dẫn lưu file: " & pat1 & ")"
+            OutputFolder = FrmOutput.TxtPath.Text
+            Label3.Text = "Danh sách file đã ký" & vbCrLf & " ( Đường dẫn lưu file: " & OutputFolder & ")"
         End If
         ' Drop one trailing backslash so that adding "\" below gives a single separator. For
         ' example, "D:\Out\" becomes "D:\Out".
-        If Microsoft.VisualBasic.Right(Trim(pat1), 1) = "\" Then
-            pat1 = Microsoft.VisualBasic.Left(pat1, Len(pat1) - 1)
+        If Microsoft.VisualBasic.Right(Trim(OutputFolder), 1) = "\" Then
+            OutputFolder = Microsoft.VisualBasic.Left(OutputFolder, Len(OutputFolder) - 1)
         Else
-            pat1 = Trim(pat1)
+            OutputFolder = Trim(OutputFolder)
         End If
         Count = 0
         TotalFile = LstName.Items.Count()
 
         ' If the picker is cancelled, nothing is signed and the queue stays as it is.
-        clase = GetCertificate()
-        If clase Is Nothing Then
+        certificate = GetCertificate()
+        If certificate Is Nothing Then
             MsgBox("Hãy chọn chứng thư số để thực hiện ký ", MsgBoxStyle.Information, "Thông báo")
             Exit Sub
         End If
@@ -97,23 +97,23 @@ ErrorHandler:
         ' Loop from the end so RemoveAt(i) on a signed item does not shift the unprocessed items
         ' below it. LstName and CboPath are matched by index.
         For i = LstName.Items.Count - 1 To 0 Step -1
-            sucess = False
+            success = False
             If Microsoft.VisualBasic.Right(Trim(VB6.GetItemString(CboPath, i)), 1) = "\" Then
-                PICOUT = Trim(VB6.GetItemString(CboPath, i)) + Trim(VB6.GetItemString(LstName, i))
+                PathFileName = Trim(VB6.GetItemString(CboPath, i)) + Trim(VB6.GetItemString(LstName, i))
             Else
-                PICOUT = Trim(VB6.GetItemString(CboPath, i)) + "\" + Trim(VB6.GetItemString(LstName, i))
+                PathFileName = Trim(VB6.GetItemString(CboPath, i)) + "\" + Trim(VB6.GetItemString(LstName, i))
             End If
-            If pat1 <> "" Then
-                TmpOut = pat1 + "\" + Trim(VB6.GetItemString(LstName, i))
+            If OutputFolder <> "" Then
+                PathOutput = OutputFolder + "\" + Trim(VB6.GetItemString(LstName, i))
             Else
-                TmpOut = PICOUT
+                PathOutput = PathFileName
             End If
             If UCase(Microsoft.VisualBasic.Right(Trim(VB6.GetItemString(LstName, i)), 3)) = "PDF" Then
-                sucess = SignHashed(clase, PICOUT, TmpOut)
+                success = SignHashed(certificate, PathFileName, PathOutput)
             ElseIf UCase(Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(Trim(VB6.GetItemString(LstName, i)), 4), 3)) = "XLS" Then
-                sucess = AddSignature(PICOUT, clase, TmpOut)
+                success = AddSignature(PathFileName, certificate, PathOutput)
             End If
-            If sucess = True Then
+            If success = True Then
                 ' Insert at the top so the signed list keeps queue order even though the loop runs
                 ' backwards.
                 Lstsign.Items.Insert(0, Trim(VB6.GetItemString(LstName, i)))

@@ -25,30 +25,30 @@ Public Class FrmSignOffline
             FileCopy(PathFileName, PathOutput)
         End If
 
-        Dim pkg2 As Package = Package.Open(PathOutput, FileMode.Open, FileAccess.ReadWrite)
+        Dim package As Package = Package.Open(PathOutput, FileMode.Open, FileAccess.ReadWrite)
 
         ' Only parts reachable from the main officeDocument relationship are collected for
         ' signing.
-        For Each relationship As PackageRelationship In pkg2.GetRelationshipsByType("http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument")
+        For Each relationship As PackageRelationship In package.GetRelationshipsByType("http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument")
             AddSignableItems(relationship, partsToDigitallySign, relationshipsToSign)
         Next
 
-        Dim signatureManager1 As PackageDigitalSignatureManager = New PackageDigitalSignatureManager(pkg2)
+        Dim signatureManager As PackageDigitalSignatureManager = New PackageDigitalSignatureManager(package)
         ' Set the signature option and sign
-        signatureManager1.CertificateOption = CertificateEmbeddingOption.InSignaturePart
+        signatureManager.CertificateOption = CertificateEmbeddingOption.InSignaturePart
 
         Dim signatureID As String = "idPackageSignature"
 
         Dim hashAlgorithm As String = SignedXml.XmlDsigSHA1Url
 
-        packageSignature = signatureManager1.Sign(partsToDigitallySign, certificate)
+        packageSignature = signatureManager.Sign(partsToDigitallySign, certificate)
 
         ' Closing writes the signature part into the file.
-        pkg2.Close()
+        package.Close()
         Return True
 ErrorHandler:
         ' Close the package if it was opened, so that the file is not left locked.
-        If Not pkg2 Is Nothing Then pkg2.Close()
+        If Not package Is Nothing Then package.Close()
         Return False
     End Function
 

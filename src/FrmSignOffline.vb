@@ -13,10 +13,8 @@ Imports Microsoft.VisualBasic.Compatibility
 Public Class FrmSignOffline
 
     Public Function AddSignature(ByVal PathFileName As String, ByVal certificate As X509Certificate2, ByVal PathOutput As String) As Boolean
-        Dim partsToSign As New List(Of Uri)
         Dim relationshipsToSign As New List(Of PackageRelationshipSelector)
         Dim partsToDigitallySign As New List(Of Uri)
-        Dim packageSignature As PackageDigitalSignature
         ' Any failure returns False, so the caller leaves the file in the unsigned queue.
         On Error GoTo ErrorHandler
         ' Sign a copy at the output path so the source file is left unchanged. When both paths are
@@ -37,11 +35,7 @@ Public Class FrmSignOffline
         ' Set the signature option and sign
         signatureManager.CertificateOption = CertificateEmbeddingOption.InSignaturePart
 
-        Dim signatureID As String = "idPackageSignature"
-
-        Dim hashAlgorithm As String = SignedXml.XmlDsigSHA1Url
-
-        packageSignature = signatureManager.Sign(partsToDigitallySign, certificate)
+        signatureManager.Sign(partsToDigitallySign, certificate)
 
         ' Closing writes the signature part into the file.
         package.Close()

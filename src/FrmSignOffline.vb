@@ -7,7 +7,6 @@ Imports System.IO.Packaging
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.Pkcs
 Imports System.Security.Cryptography.X509Certificates
-Imports System.Security.Cryptography.Xml
 Imports Microsoft.VisualBasic.Compatibility
 
 Public Class FrmSignOffline
